@@ -485,7 +485,7 @@ Public Class TheOrcaOffsetTableCommand
     script &= vbTab & vbTab & vbTab & "PrintRow=0" & vbCrLf
     script &= vbTab & vbTab & vbTab & "For i = 0 To NumberOfStations-1" & vbCrLf
     script &= vbTab & vbTab & vbTab & vbTab & "NumberOfPrintRows = NumberOfButtockHts(i,0) 'start with the first buttock" & vbCrLf
-    script &= vbTab & vbTab & vbTab & vbTab & "For j=0 To NumberOfButtocks - 1" & vbCrLf
+    script &= vbTab & vbTab & vbTab & vbTab & "For j=0 To NumberOfButtocks + NumberOf3DCurves - 1" & vbCrLf
     script &= vbTab & vbTab & vbTab & vbTab & vbTab & "If NumberOfButtockHts(i,j) > NumberOfPrintRows Then NumberOfPrintRows=NumberOfButtockHts(i,j)" & vbCrLf
     script &= vbTab & vbTab & vbTab & vbTab & "Next  " & vbCrLf
     ' One sheet row is written for each intersection number a. Row a shows the a-th intersection
@@ -522,9 +522,9 @@ Public Class TheOrcaOffsetTableCommand
     script &= vbTab & vbTab & vbTab & "TotalPrintRowsWL=0" & vbCrLf
     script &= vbTab & vbTab & vbTab & "For i = 0 To NumberOfStations-1" & vbCrLf
     script &= vbTab & vbTab & vbTab & vbTab & "'Find the max number of waterline intersections at this station; this is the number of print rows for this station" & vbCrLf
-    ' For the waterline table, the row count per station is taken from the waterline columns only.
+    ' For the waterline table, the row count per station is taken from the waterline and 3D columns.
     script &= vbTab & vbTab & vbTab & vbTab & "NumberOfPrintRows = NumberOfWaterlineHB(i,0) 'start with the first waterline" & vbCrLf
-    script &= vbTab & vbTab & vbTab & vbTab & "For j=0 To NumberOfWaterlines - 1" & vbCrLf
+    script &= vbTab & vbTab & vbTab & vbTab & "For j=0 To NumberOfWaterlines + NumberOf3DCurves - 1" & vbCrLf
     script &= vbTab & vbTab & vbTab & vbTab & vbTab & "If NumberOfWaterlineHB(i,j) > NumberOfPrintRows Then NumberOfPrintRows=NumberOfWaterlineHB(i,j)" & vbCrLf
     script &= vbTab & vbTab & vbTab & vbTab & "Next" & vbCrLf
     script &= vbTab & vbTab & vbTab & vbTab & "TotalPrintRowsWL = TotalPrintRowsWL + NumberOfPrintRows " & vbCrLf
@@ -552,7 +552,7 @@ Public Class TheOrcaOffsetTableCommand
     script &= vbTab & vbTab & vbTab & "PrintRow=0" & vbCrLf
     script &= vbTab & vbTab & vbTab & "For i = 0 To NumberOfStations-1" & vbCrLf
     script &= vbTab & vbTab & vbTab & vbTab & "NumberOfPrintRows = NumberOfWaterlineHB(i,0) 'start with the first waterline" & vbCrLf
-    script &= vbTab & vbTab & vbTab & vbTab & "For j=0 To NumberOfWaterlines - 1" & vbCrLf
+    script &= vbTab & vbTab & vbTab & vbTab & "For j=0 To NumberOfWaterlines + NumberOf3DCurves - 1" & vbCrLf
     script &= vbTab & vbTab & vbTab & vbTab & vbTab & "If NumberOfWaterlineHB(i,j) > NumberOfPrintRows Then NumberOfPrintRows=NumberOfWaterlineHB(i,j)" & vbCrLf
     script &= vbTab & vbTab & vbTab & vbTab & "Next  " & vbCrLf
     script &= vbTab & vbTab & vbTab & vbTab & "For a = 1 To NumberOfPrintRows" & vbCrLf

@@ -61,4 +61,14 @@ Public Class PlugInTests
     Assert.Empty(open)
   End Sub
 
+  <Fact>
+  Public Sub RowCountsSpanEveryColumnOfTheirTable()
+    Dim lines As String() = RunCommand().Split({vbCrLf}, StringSplitOptions.None).Select(Function(l) l.Trim()).ToArray()
+    Dim loops = Enumerable.Range(0, lines.Length - 1).Where(Function(i) lines(i).StartsWith("NumberOfPrintRows = ")) _
+                          .Select(Function(i) lines(i + 1))
+    Dim buttocks As String = "For j=0 To NumberOfButtocks + NumberOf3DCurves - 1"
+    Dim waterlines As String = "For j=0 To NumberOfWaterlines + NumberOf3DCurves - 1"
+    Assert.Equal({buttocks, buttocks, waterlines, waterlines}, loops)
+  End Sub
+
 End Class
