@@ -66,6 +66,7 @@ Public Class TheOrcaOffsetTableCommand
     ' fixed world axes below.
     script &= vbTab & "If err Then" & vbCrLf
     script &= vbTab & vbTab & "orcaFound = False" & vbCrLf
+    script &= vbTab & vbTab & "Err.Clear" & vbCrLf
     script &= vbTab & "End If" & vbCrLf
     ' Any Exit Sub taken before successful is set to True makes the caller show "Error
     ' Encountered" as well as the exit's own message. The validation exits set True so that only
@@ -189,7 +190,7 @@ Public Class TheOrcaOffsetTableCommand
     script &= vbTab & vbTab & "Next " & vbCrLf
     ' The trimmed array holds only the matching curves, in model order.
     script &= vbTab & vbTab & "ReDim Preserve arrCurves(NumberOfOrcaCurves-1)" & vbCrLf
-    script &= vbTab & vbTab & "If IsNull (arrCurves) Then" & vbCrLf
+    script &= vbTab & vbTab & "If NumberOfOrcaCurves = 0 Then" & vbCrLf
     script &= vbTab & vbTab & vbTab & "Rhino.Messagebox ""No Orca3D Sections.""" & vbCrLf
     script &= vbTab & vbTab & vbTab & "Exit Sub" & vbCrLf
     script &= vbTab & vbTab & "End If" & vbCrLf
@@ -984,8 +985,8 @@ Public Class TheOrcaOffsetTableCommand
     ' reference.
     script &= vbTab & vbTab & "app.UserControl = True " & vbCrLf
     script &= " " & vbCrLf
-    ' Err still holds the last error raised anywhere above, because Resume Next skipped it. The
-    ' exit leaves successful False, so the caller's "Error Encountered" box follows this one.
+    ' Err still holds the last error raised after the plug-in lookup, because Resume Next skipped
+    ' it. The exit leaves successful False, so the caller's "Error Encountered" box follows this one.
     script &= vbTab & vbTab & "If Err <> 0 Then " & vbCrLf
     script &= vbTab & vbTab & vbTab & "Rhino.Messagebox Err,,""Orca3D Offset Table""" & vbCrLf
     script &= vbTab & vbTab & vbTab & "Exit Sub" & vbCrLf
