@@ -15,8 +15,7 @@ Public Class MonkeyScriptWrapperPlugin
     Public Overrides Function PlugInID() As System.Guid
         ' The host identifies the plug-in by this GUID; the loader module name embeds the same
         ' value.
-        Dim new_guid As New Guid("{498171c5-b8eb-4b39-605d-219e33e20dec}")
-        Return new_guid
+        Return New Guid("{498171c5-b8eb-4b39-605d-219e33e20dec}")
     End Function
 
     Public Overrides Function PlugInName() As String
