@@ -1,6 +1,5 @@
 Imports System.Runtime.InteropServices
 Imports System.Resources
-Imports Rhino
 Imports RMA.Rhino
 Imports System.Windows.Forms
 
